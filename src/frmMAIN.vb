@@ -376,6 +376,10 @@ Public Class frmMAIN
 
     End Sub
 
+    Private Sub ConsoleWrite(ByVal MSG As String)
+        Console.Write(MSG & vbCrLf)
+    End Sub
+
     Private Sub rasDialer_DialCompleted(ByVal sender As Object, ByVal e As DialCompletedEventArgs) Handles rasDialer.DialCompleted
 
         Dim FIRST_CONNTIME As DateTime
