@@ -99,6 +99,7 @@ Public Class frmMAIN
                 reqparm.Remove("NAS_IP")
                 reqparm.Remove("RESULT")
                 reqparm.Remove("RESULT_TIME")
+                reqparm.Remove("CHECK_IDX")
                 Console.Write(Nas & vbCrLf)
 
                 'ICMP를 보내고 결과 값을 RESULT로 리턴합니다.
@@ -535,8 +536,8 @@ Public Class frmMAIN
                     End If
                 End If
                 If My.Settings.ViewALARM.Count > 5 Then
-                    For i As Integer = 0 To My.Settings.ViewALARM.Count - 5
-                        My.Settings.ViewALARM.RemoveAt(i)
+                    For i As Integer = 0 To My.Settings.ViewALARM.Count - 6
+                        My.Settings.ViewALARM.RemoveAt(0)
                     Next
 
                 End If

@@ -1,18 +1,16 @@
-Imports System.Collections.Concurrent
 Imports System.Net
 Imports System.Reflection
 Imports System.Threading
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Runs the tests' forms on one UI thread, as the program runs its own, answers the message
-' boxes that they show, and serves the VPN service's stand-in on a free loopback port.
+' Runs the tests' forms, answers the message boxes that they show, and serves the VPN service's stand-in on a free loopback port.
 Friend Module Harness
     Public ReadOnly Settings As Global.CYDAVEL.My.MySettings = Global.CYDAVEL.My.MySettings.Default
     Public ReadOnly Service As VpnServer.VpnService = StartService()
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Answers As New Queue(Of MsgBoxResult)
-    Private ReadOnly Work As New BlockingCollection(Of Action)
+    Private ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
     Private ReadOnly UiThread As Thread = StartUiThread()
 
     Private Function StartService() As VpnServer.VpnService
@@ -29,6 +27,15 @@ Friend Module Harness
         Return started
     End Function
 
+    Private Sub AnswerMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each box As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If box.GetType().Name = "MessageBoxForm" AndAlso box.DialogResult = DialogResult.None Then
+                Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
+                box.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), MsgBoxResult.Ok)
+            End If
+        Next
+    End Sub
+
     Private Function StartUiThread() As Thread
         Dim ui As New Thread(Sub()
                                  SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
@@ -43,16 +50,8 @@ Friend Module Harness
         Return ui
     End Function
 
-    Private Sub AnswerMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
-        For Each box As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If box.GetType().Name = "MessageBoxForm" AndAlso box.DialogResult = DialogResult.None Then
-                Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
-                box.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), MsgBoxResult.Ok)
-            End If
-        Next
-    End Sub
-
-    ' Creates frmMAIN after prepare has set the saved settings, shows it and runs body on the UI thread.
+    ' Creates frmMAIN after prepare has set the saved settings, shows it and runs body on the UI
+    ' thread, the one thread of the tests' forms, as the program has one for its own.
     Public Sub WithForm(ByVal body As Action(Of frmMAIN), Optional ByVal prepare As Action = Nothing)
         Dim failure As Exception = Nothing
         Dim done As New ManualResetEventSlim
@@ -81,7 +80,7 @@ Friend Module Harness
                      End Try
                      done.Set()
                  End Sub)
-        Assert.True(done.Wait(TimeSpan.FromMinutes(1)), "the form's test did not end")
+        Assert.True(done.Wait(TimeSpan.FromSeconds(40)), "the form's test did not end")
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
