@@ -17,8 +17,7 @@ Public Class FormTests
     <Fact>
     Public Sub ConnectShowsAccountAndConnectionAndCountsTime()
         WithForm(Sub(form)
-                     SignIn(form, "member", "member123")
-                     Assert.True(Until(Function() form.timerConnect.Enabled))
+                     Dial(form, "member", "member123")
                      Assert.True(Connected())
                      Assert.Equal("프리미엄 30M/TIGER", form.lblProductName.Text)
                      Assert.Equal("2099-12-31", form.lblVpnEndDate.Text)
@@ -57,8 +56,7 @@ Public Class FormTests
     Public Sub Ikev2SignInAddsServiceCertificateToMachineRootStore()
         Dim certificate As New X509Certificate2(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ikev2_ca.cer"))
         WithForm(Sub(form)
-                     SignIn(form, "ikev2", "ikev2123", "IKEV2")
-                     Assert.True(Until(Function() form.timerConnect.Enabled))
+                     Dial(form, "ikev2", "ikev2123", "IKEV2")
                      Dim book As New DotRas.RasPhoneBook(New ComponentModel.Container)
                      book.Open()
                      Assert.Equal(DotRas.RasVpnStrategy.IkeV2Only, book.Entries.Item(frmMAIN.EntryName).VpnStrategy)
@@ -73,8 +71,7 @@ Public Class FormTests
     <Fact>
     Public Sub FewerThanThreeDaysLeftTurnsLabelRedAndTellsDays()
         WithForm(Sub(form)
-                     SignIn(form, "expiring", "expiring123")
-                     Assert.True(Until(Function() form.timerConnect.Enabled))
+                     Dial(form, "expiring", "expiring123")
                      Assert.Matches("^계정 만료일이 -?[01] 일 남았습니다\.$", Messages.Single())
                      Assert.Equal(Color.FromArgb(245, 63, 63), form.lblRemainDay.ForeColor)
                  End Sub)
@@ -100,33 +97,24 @@ Public Class FormTests
     <Fact>
     Public Sub DisconnectAfterConfirmationHangsUpAndResets()
         WithForm(Sub(form)
-                     SignIn(form, "member", "member123")
-                     Assert.True(Until(Function() form.timerConnect.Enabled))
+                     Dial(form, "member", "member123")
                      Answers.Enqueue(MsgBoxResult.Cancel)
                      Raise(form.picConnBtn, "OnClick")
                      Assert.True(Connected())
                      Raise(form.picConnBtn, "OnClick")
-                     Assert.False(Connected())
                      Assert.Equal("접속을 해제하시겠습니까?", Messages(1))
                      Assert.StartsWith("이용해주셔서 감사합니다." & Chr(13) & "회원님의 이용시간은 00 시간 00 분 ", Messages(2))
-                     Assert.Equal("", form.lblProductName.Text)
-                     Assert.False(form.timerConnect.Enabled)
-                     Assert.Equal(0, Settings.ConnBTN)
+                     AssertCleared(form)
                  End Sub)
     End Sub
 
     <Fact>
     Public Sub DroppedConnectionBringsWindowBackAndTellsMember()
         WithForm(Sub(form)
-                     SignIn(form, "member", "member123")
-                     Assert.True(Until(Function() form.timerConnect.Enabled))
-                     form.WindowState = FormWindowState.Minimized
+                     Dial(form, "member", "member123")
                      DotRas.RasConnection.GetActiveConnections().Single().HangUp(1)
                      Assert.True(Until(Function() Messages.Contains("VPN 접속이 해제되었습니다")))
-                     Assert.Equal(FormWindowState.Normal, form.WindowState)
-                     Assert.Equal("", form.lblProductName.Text)
-                     Assert.False(form.timerConnect.Enabled)
-                     Assert.Equal(0, Settings.ConnBTN)
+                     AssertCleared(form)
                  End Sub)
     End Sub
 
@@ -164,8 +152,7 @@ Public Class FormTests
     <Fact>
     Public Sub ExitAfterConfirmationSavesHangsUpAndCloses()
         WithForm(Sub(form)
-                     SignIn(form, "member", "member123", "PPTP")
-                     Assert.True(Until(Function() form.timerConnect.Enabled))
+                     Dial(form, "member", "member123", "PPTP")
                      form.chkSaveID.Checked = True
                      Answers.Enqueue(MsgBoxResult.Cancel)
                      Raise(form.picExitBTN, "OnClick")

@@ -107,6 +107,18 @@ Friend Module Harness
         Raise(form.picConnBtn, "OnClick")
     End Sub
 
+    Public Sub Dial(ByVal form As frmMAIN, ByVal id As String, ByVal password As String, Optional ByVal type As String = "L2TP")
+        SignIn(form, id, password, type)
+        Assert.True(Until(Function() form.timerConnect.Enabled), "not connected")
+    End Sub
+
+    Public Sub AssertCleared(ByVal form As frmMAIN)
+        Assert.False(Connected())
+        Assert.Equal("", form.lblProductName.Text)
+        Assert.False(form.timerConnect.Enabled)
+        Assert.Equal(0, Settings.ConnBTN)
+    End Sub
+
     Public Function Connected() As Boolean
         Return DotRas.RasConnection.GetActiveConnections().Any(Function(c) c.EntryName = frmMAIN.EntryName)
     End Function
