@@ -1,8 +1,6 @@
 ' Stand-in for DotRas (Windows' Remote Access Service is not to be had here): the connections
 ' that the dialer opened, and the watcher that tells when one ends.
 
-Imports System.Net.Sockets
-
 Public Enum RasProjectionType
     Ip
 End Enum

@@ -2,9 +2,6 @@
 ' which can't be had here. It is reached as an HTTP proxy: the program's requests keep their
 ' URLs, and every answer is built from the request and the data file (service.xml).
 
-Imports System.Collections.Specialized
-Imports System.IO
-
 Public Class VpnService
     Private ReadOnly data As XElement
     Private ReadOnly listener As New HttpListener

@@ -1,6 +1,3 @@
-Imports System.Drawing
-Imports System.Security.Cryptography.X509Certificates
-
 Public Class FormTests
     <Fact>
     Public Sub StartOpensWindowWithImagesAndDownloadedBanner()
@@ -25,6 +22,7 @@ Public Class FormTests
                      Assert.Equal("127.0.0.1", form.lblUseIP.Text)
                      Assert.StartsWith("만료 -", form.lblRemainDay.Text)
                      Assert.Equal(Date.Now.ToString("yyyy년 MM월 dd일"), form.lblConnStartTime1.Text)
+                     Assert.Matches("^\d\d:\d\d:\d\d$", form.lblConnStartTime2.Text)
                      Assert.Empty(Messages)
                      Assert.True(Until(Function() form.lblConnTime.Text = "00:00:01", 3))
                  End Sub)

@@ -1,10 +1,7 @@
-Imports System.Net
-Imports System.Reflection
-Imports System.Threading
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Runs the tests' forms, answers the message boxes that they show, and serves the VPN service's stand-in on a free loopback port.
+' Runs the tests' forms, answers the message boxes that they show, and serves the VPN
+' service's stand-in on a free loopback port.
 Friend Module Harness
     Public ReadOnly Settings As Global.CYDAVEL.My.MySettings = Global.CYDAVEL.My.MySettings.Default
     Public ReadOnly Service As VpnServer.VpnService = StartService()
