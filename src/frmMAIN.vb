@@ -529,11 +529,11 @@ Public Class frmMAIN
                             My.Settings.ViewALARM.Add(idx)
                         End If
                         ShowBaloonTip(TITLE, MSG, 5000)
-                        idx = Nothing
-                        TITLE = Nothing
-                        MSG = Nothing
                         Threading.Thread.Sleep(5000)
                     End If
+                    idx = Nothing
+                    TITLE = Nothing
+                    MSG = Nothing
                 End If
                 If My.Settings.ViewALARM.Count > 5 Then
                     For i As Integer = 0 To My.Settings.ViewALARM.Count - 6
@@ -553,9 +553,9 @@ Public Class frmMAIN
 
         Dim reader As XmlReader
         Dim SubPW As String = Uri.EscapeDataString(txtPW.Text)
-        reader = XmlReader.Create("http://auth.vpnservice.example/S2/USER_AUTH.php?VPN_ID=" & txtID.Text & "&VPN_PW=" & SubPW)
         CHECK_ROUTE = False
         Try
+            reader = XmlReader.Create("http://auth.vpnservice.example/S2/USER_AUTH.php?VPN_ID=" & txtID.Text & "&VPN_PW=" & SubPW)
             While reader.Read()
                 Select Case reader.NodeType
                     Case XmlNodeType.Element

@@ -38,9 +38,16 @@ Public Class FormTests
                          ({"busy", "busy123", "L2TP", "중복접속은 허용되지 않습니다."}),
                          ({"nonas", "nonas123", "L2TP", "접속 정보를 수신할수없습니다."}),
                          ({"ikev2", "ikev2123", "L2TP", "이용할수없는 접속방법입니다."}),
-                         ({"member", "member123", "IKEV2", "이용할수없는 접속방법입니다."})}
+                         ({"member", "member123", "IKEV2", "이용할수없는 접속방법입니다."}),
+                         ({"member", "member123", "L2TP", "접속에 필요한정보를 받아올수 없습니다.", "service down"})}
                          Messages.Clear()
-                         SignIn(form, attempt(0), attempt(1), attempt(2))
+                         Dim serviceProxy As IWebProxy = WebRequest.DefaultWebProxy
+                         If attempt.Length > 4 Then WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", FreePort())
+                         Try
+                             SignIn(form, attempt(0), attempt(1), attempt(2))
+                         Finally
+                             WebRequest.DefaultWebProxy = serviceProxy
+                         End Try
                          Assert.True(Messages.Count = 1 AndAlso Messages(0).Contains(attempt(3)), String.Join(" ", attempt) & ": " & String.Join("|", Messages))
                          Assert.Equal(0, Settings.ConnBTN)
                          Assert.True(form.picConnBtn.Enabled)
@@ -120,16 +127,17 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub UnseenNoticeShowsOnceAndLastFiveAreKept()
+    Public Sub UnseenNoticeAfterSeenOneShowsItsOwnTextAndLastFiveAreKept()
         WithForm(Sub(form)
-                     Assert.True(Until(Function() Settings.ViewALARM.Contains("101") AndAlso Settings.ViewALARM.Count = 5, 15))
+                     Assert.True(Until(Function() Settings.ViewALARM.Contains("102") AndAlso Settings.ViewALARM.Count = 5, 15))
                      Until(Function() False, 1)
-                     Assert.Equal({"2", "3", "4", "102", "101"}, Settings.ViewALARM.Cast(Of String)())
-                     Assert.Equal("서비스 안내", form.NotiftIcon1.BalloonTipTitle)
+                     Assert.Equal({"2", "3", "4", "101", "102"}, Settings.ViewALARM.Cast(Of String)())
+                     Assert.Equal("점검 안내", form.NotiftIcon1.BalloonTipTitle)
+                     Assert.Equal("매주 화요일 새벽 4시에 서버 점검이 있습니다.", form.NotiftIcon1.BalloonTipText)
                  End Sub, Sub()
                               ' The notices thread of the form before may still be reading.
                               Threading.Thread.Sleep(2000)
-                              Settings.ViewALARM = New ArrayList From {"1", "2", "3", "4", "102"}
+                              Settings.ViewALARM = New ArrayList From {"1", "2", "3", "4", "101"}
                           End Sub)
     End Sub
 

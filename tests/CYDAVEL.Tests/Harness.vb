@@ -14,14 +14,18 @@ Friend Module Harness
         Dim data As XElement = XElement.Load(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "service.xml"))
         data.Add(<ACCOUNT ID="expiring" PW="expiring123" NAS="127.0.0.1" PDNAME="스탠다드 10M" VPNMODE="L2TP" CHECKROUTE="0" INUSE="0"
                      ENDDATE=<%= Date.Today.AddDays(1).ToString("yyyy-MM-dd HH:mm:ss") %>/>)
-        Dim free As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        free.Start()
-        Dim port As Integer = CType(free.LocalEndpoint, IPEndPoint).Port
-        free.Stop()
+        Dim port As Integer = FreePort()
         Dim started As New VpnServer.VpnService(data)
         started.Start(port)
         WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", port)
         Return started
+    End Function
+
+    Public Function FreePort() As Integer
+        Dim free As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        free.Start()
+        FreePort = CType(free.LocalEndpoint, IPEndPoint).Port
+        free.Stop()
     End Function
 
     Private Sub AnswerMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
