@@ -8,6 +8,7 @@ Imports System.Runtime.InteropServices
 
 Public Class clsPING
     Declare Auto Function IcmpCreateFile Lib "ICMP.DLL" () As IntPtr 'A HANDLE
+    Declare Auto Function IcmpCloseHandle Lib "ICMP.DLL" (ByVal IcmpHandle As IntPtr) As Integer
     Declare Auto Function IcmpSendEcho Lib "ICMP.DLL" (ByVal IcmpHandle As IntPtr, ByVal DestinationAddress As Integer, ByVal RequestData As String, ByVal RequestSize As Integer, ByRef RequestOptions As ICMP_OPTIONS, ByRef ReplyBuffer As ICMP_ECHO_REPLY, ByVal ReplySize As Integer, ByVal Timeout As Integer) As Integer
 
     Private Const ICMP_SUCCESS As Long = 0
@@ -85,7 +86,7 @@ Public Class clsPING
         RoundTrip = PingReply.RoundTripTime
 
         ' The result is 0 on any failure and the round trip in ms on success.
-        If PingReply.Status = ICMP_SUCCESS Then
+        If lReturnVal <> 0 AndAlso PingReply.Status = ICMP_SUCCESS Then
             ' A reply under 1 ms reports 0 ms, so 1 is returned to keep it distinct from failure.
             If RoundTrip = 0 Then
                 Ping = 1
@@ -94,6 +95,7 @@ Public Class clsPING
             End If
         End If
 
+        IcmpCloseHandle(lPort)
         lPort = Nothing
         IP = Nothing
         PingOptions = Nothing

@@ -456,13 +456,13 @@ Public Class frmMAIN
             Dim data As Byte() = WebClient.DownloadData(WebBannerImgURL)
             Dim stm As New IO.MemoryStream(data)
             Me.picBanner.Image = New System.Drawing.Bitmap(stm)
-            Me.lblVersion.Text = "V "
-            Me.lblVersion.Text = Me.lblVersion.Text & My.Application.Info.Version.Major.ToString()
-            Me.lblVersion.Text = Me.lblVersion.Text & "." & My.Application.Info.Version.MajorRevision.ToString()
-            lblStatusBar.Text = StatusBarMSG
         Catch ex As Exception
             Console.Write("Can Download TOP Banner IMG From APP Server")
         End Try
+        Me.lblVersion.Text = "V "
+        Me.lblVersion.Text = Me.lblVersion.Text & My.Application.Info.Version.Major.ToString()
+        Me.lblVersion.Text = Me.lblVersion.Text & "." & My.Application.Info.Version.Minor.ToString()
+        lblStatusBar.Text = StatusBarMSG
 
     End Sub
 
@@ -524,7 +524,7 @@ Public Class frmMAIN
                 End Select
                 Threading.Thread.Sleep(HTLEFT)
                 If idx <> Nothing And TITLE <> Nothing And MSG <> Nothing = True Then
-                    If My.Settings.ViewALARM.ToArray.Any(Function(x) x.ToString.Contains(idx)) = False Then
+                    If My.Settings.ViewALARM.ToArray.Any(Function(x) x.ToString = idx) = False Then
                         If idx > 0 Then
                             My.Settings.ViewALARM.Add(idx)
                         End If
@@ -587,19 +587,21 @@ Public Class frmMAIN
                                     DisconnConnector() : Exit Sub
                                 End If
 
-                                Dim location, strDir As String
-                                location = "http://auth.vpnservice.example/S2/IKEV2_CERT_DOWN.php?VPN_ID=" & txtID.Text & "&VPN_PW=" & txtPW.Text
-                                strDir = "cydavel.ikev2..txt"
+                                If VPN_MODE = "IKEV2" Then
+                                    Dim location, strDir As String
+                                    location = "http://auth.vpnservice.example/S2/IKEV2_CERT_DOWN.php?VPN_ID=" & txtID.Text & "&VPN_PW=" & SubPW
+                                    strDir = "cydavel.ikev2..txt"
 
-                                Dim client = New System.Net.WebClient
-                                client.DownloadFile(location, strDir)
+                                    Dim client = New System.Net.WebClient
+                                    client.DownloadFile(location, strDir)
 
-                                Dim objCert As Security.Cryptography.X509Certificates.X509Certificate2
-                                Dim objStore As Security.Cryptography.X509Certificates.X509Store
-                                objCert = New Security.Cryptography.X509Certificates.X509Certificate2(strDir)
-                                objStore = New Security.Cryptography.X509Certificates.X509Store(Security.Cryptography.X509Certificates.StoreName.Root, Security.Cryptography.X509Certificates.StoreLocation.LocalMachine)
-                                objStore.Open(Security.Cryptography.X509Certificates.OpenFlags.ReadWrite)
-                                objStore.Add(objCert)
+                                    Dim objCert As Security.Cryptography.X509Certificates.X509Certificate2
+                                    Dim objStore As Security.Cryptography.X509Certificates.X509Store
+                                    objCert = New Security.Cryptography.X509Certificates.X509Certificate2(strDir)
+                                    objStore = New Security.Cryptography.X509Certificates.X509Store(Security.Cryptography.X509Certificates.StoreName.Root, Security.Cryptography.X509Certificates.StoreLocation.LocalMachine)
+                                    objStore.Open(Security.Cryptography.X509Certificates.OpenFlags.ReadWrite)
+                                    objStore.Add(objCert)
+                                End If
 
                             Case "PDNAME"
                                 PD_NAME = reader.ReadInnerXml().ToString().Trim()
@@ -675,6 +677,7 @@ Public Class frmMAIN
         Try
             timerConnect.Stop()
             DisconnConnector()
+            ConnTIME = Nothing
 
             If Me.WindowState = FormWindowState.Minimized Then
                 Me.WindowState = FormWindowState.Normal
@@ -776,7 +779,6 @@ Public Class frmMAIN
                 POPUP(0, "접속을 해제하고있습니다.", "잠시만기다려주십시요.", False, True)
                 picConnBtn.Enabled = False
                 rasWatch.EnableRaisingEvents = False
-                rasWatch.Dispose()
                 Dim strTimes As String
                 Dim strTime(3) As String
                 PrintStatus("Disconnect Connector..")

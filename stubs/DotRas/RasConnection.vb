@@ -68,9 +68,10 @@ Public Class RasConnectionWatcher
     Inherits Component
     Implements ISupportInitialize
 
-    ' Armed watchers stay here after Dispose: the program arms one again at each connection.
     Private Shared ReadOnly Armed As New List(Of RasConnectionWatcher)
     Private _enableRaisingEvents As Boolean
+    ' A disposed watcher is released: armed again, it still raises no event.
+    Private disposed As Boolean
 
     Public Property Handle As RasHandle
     Public Event Disconnected As EventHandler(Of RasConnectionEventArgs)
@@ -88,7 +89,7 @@ Public Class RasConnectionWatcher
             _enableRaisingEvents = value
             SyncLock Armed
                 Armed.Remove(Me)
-                If value Then Armed.Add(Me)
+                If value AndAlso Not disposed Then Armed.Add(Me)
             End SyncLock
         End Set
     End Property
@@ -105,6 +106,12 @@ Public Class RasConnectionWatcher
 
     Private Sub OnDisconnected(ByVal connection As RasConnection)
         RaiseEvent Disconnected(Me, New RasConnectionEventArgs(connection))
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        disposed = True
+        EnableRaisingEvents = False
+        MyBase.Dispose(disposing)
     End Sub
 
     Public Sub BeginInit() Implements ISupportInitialize.BeginInit

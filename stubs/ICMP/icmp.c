@@ -1,6 +1,7 @@
-/* Stand-in for ICMP.DLL, the Windows library that clsPING declares: just IcmpCreateFile and
-   IcmpSendEcho, with the layouts that clsPING gives. It sends a real ICMP echo through a raw
-   socket (the machine runs as root) and waits for the reply at most the timeout given. */
+/* Stand-in for ICMP.DLL, the Windows library that clsPING declares: just IcmpCreateFile,
+   IcmpSendEcho and IcmpCloseHandle, with the layouts that clsPING gives. The handle is a raw
+   socket (the machine runs as root), open until IcmpCloseHandle; an echo is sent through it
+   and its reply awaited at most the timeout given. */
 #include <netinet/in.h>
 #include <poll.h>
 #include <stdint.h>
@@ -50,9 +51,15 @@ static long elapsed_ms(const struct timespec *start)
     return (now.tv_sec - start->tv_sec) * 1000 + (now.tv_nsec - start->tv_nsec) / 1000000;
 }
 
+/* INVALID_HANDLE_VALUE, -1, when the socket can't be opened. */
 void *IcmpCreateFile(void)
 {
-    return (void *)1;
+    return (void *)(intptr_t)socket(AF_INET, SOCK_RAW, IPPROTO_ICMP);
+}
+
+int IcmpCloseHandle(void *handle)
+{
+    return close((int)(intptr_t)handle) == 0;
 }
 
 int IcmpSendEcho(void *handle, uint32_t destination, const char *request, int requestSize,
@@ -62,12 +69,11 @@ int IcmpSendEcho(void *handle, uint32_t destination, const char *request, int re
     uint16_t id = (uint16_t)getpid(), seq = ++sequence;
     struct sockaddr_in to = {.sin_family = AF_INET, .sin_addr.s_addr = destination};
     struct timespec start;
-    int fd, replies = 0;
+    int fd = (int)(intptr_t)handle, replies = 0;
 
-    (void)handle;
     memset(reply, 0, (size_t)replySize < sizeof *reply ? (size_t)replySize : sizeof *reply);
     reply->Status = IP_GENERAL_FAILURE;
-    if (requestSize < 0 || requestSize > 250 || (fd = socket(AF_INET, SOCK_RAW, IPPROTO_ICMP)) < 0)
+    if (requestSize < 0 || requestSize > 250 || fd < 0)
         return 0;
     if (options && options->Ttl) {
         int ttl = options->Ttl;
@@ -81,10 +87,8 @@ int IcmpSendEcho(void *handle, uint32_t destination, const char *request, int re
     packet[2] = sum >> 8, packet[3] = sum & 0xFF;
 
     clock_gettime(CLOCK_MONOTONIC, &start);
-    if (sendto(fd, packet, 8 + (size_t)requestSize, 0, (struct sockaddr *)&to, sizeof to) < 0) {
-        close(fd);
+    if (sendto(fd, packet, 8 + (size_t)requestSize, 0, (struct sockaddr *)&to, sizeof to) < 0)
         return 0;
-    }
     reply->Status = IP_REQ_TIMED_OUT;
     for (long left = timeout; left > 0; left = timeout - elapsed_ms(&start)) {
         struct pollfd wait = {.fd = fd, .events = POLLIN};
@@ -107,6 +111,5 @@ int IcmpSendEcho(void *handle, uint32_t destination, const char *request, int re
         replies = 1;
         break;
     }
-    close(fd);
     return replies;
 }

@@ -37,7 +37,7 @@ Public Class FormTests
                          ({"member", "wrong", "L2TP", "회원 아이디나 비밀번호를 확인하십시요."}),
                          ({"busy", "busy123", "L2TP", "중복접속은 허용되지 않습니다."}),
                          ({"nonas", "nonas123", "L2TP", "접속 정보를 수신할수없습니다."}),
-                         ({"ikev2", "ikev2123", "L2TP", "이용할수없는 접속방법입니다."}),
+                         ({"ikev2", "ikev2&123", "L2TP", "이용할수없는 접속방법입니다."}),
                          ({"member", "member123", "IKEV2", "이용할수없는 접속방법입니다."}),
                          ({"member", "member123", "L2TP", "접속에 필요한정보를 받아올수 없습니다.", "service down"})}
                          Messages.Clear()
@@ -63,8 +63,12 @@ Public Class FormTests
         Using store As New X509Store(StoreName.Root, StoreLocation.LocalMachine)
             store.Open(OpenFlags.ReadWrite)
             store.Remove(certificate)
+            WithForm(Sub(form) Dial(form, "member", "member123"))
+            store.Close()
+            store.Open(OpenFlags.ReadWrite)
+            Assert.DoesNotContain(certificate.Thumbprint, store.Certificates.Cast(Of X509Certificate2)().Select(Function(c) c.Thumbprint))
             WithForm(Sub(form)
-                         Dial(form, "ikev2", "ikev2123", "IKEV2")
+                         Dial(form, "ikev2", "ikev2&123", "IKEV2")
                          Dim book As New DotRas.RasPhoneBook(New ComponentModel.Container)
                          book.Open()
                          Assert.Equal(DotRas.RasVpnStrategy.IkeV2Only, book.Entries.Item(frmMAIN.EntryName).VpnStrategy)
@@ -119,10 +123,17 @@ Public Class FormTests
     <Fact>
     Public Sub DroppedConnectionBringsWindowBackAndTellsMember()
         WithForm(Sub(form)
+                     ' A drop is told after a disconnect and a new connection too.
                      Dial(form, "member", "member123")
+                     Raise(form.picConnBtn, "OnClick")
+                     Dial(form, "member", "member123")
+                     Assert.True(Until(Function() form.lblConnTime.Text = "00:00:01", 3))
                      DotRas.RasConnection.GetActiveConnections().Single().HangUp(1)
                      Assert.True(Until(Function() Messages.Contains("VPN 접속이 해제되었습니다")))
                      AssertCleared(form)
+                     ' The next connection counts its time from zero.
+                     Dial(form, "member", "member123")
+                     Assert.True(Until(Function() form.lblConnTime.Text = "00:00:01", 3), form.lblConnTime.Text)
                  End Sub)
     End Sub
 
