@@ -582,12 +582,7 @@ Public Class frmMAIN
                                         MsgBox("해당계정이 이용할수없는 접속방법입니다.")
                                         DisconnConnector() : Exit Sub
                                     End If
-                                ElseIf cboConnType.Text = "IKEV2" Then
-                                    MsgBox("해당계정이 이용할수없는 접속방법입니다.")
-                                    DisconnConnector() : Exit Sub
-                                End If
 
-                                If VPN_MODE = "IKEV2" Then
                                     Dim location, strDir As String
                                     location = "http://auth.vpnservice.example/S2/IKEV2_CERT_DOWN.php?VPN_ID=" & txtID.Text & "&VPN_PW=" & SubPW
                                     strDir = "cydavel.ikev2..txt"
@@ -601,6 +596,9 @@ Public Class frmMAIN
                                     objStore = New Security.Cryptography.X509Certificates.X509Store(Security.Cryptography.X509Certificates.StoreName.Root, Security.Cryptography.X509Certificates.StoreLocation.LocalMachine)
                                     objStore.Open(Security.Cryptography.X509Certificates.OpenFlags.ReadWrite)
                                     objStore.Add(objCert)
+                                ElseIf cboConnType.Text = "IKEV2" Then
+                                    MsgBox("해당계정이 이용할수없는 접속방법입니다.")
+                                    DisconnConnector() : Exit Sub
                                 End If
 
                             Case "PDNAME"
