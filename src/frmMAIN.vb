@@ -522,7 +522,7 @@ Public Class frmMAIN
                                 MSG = reader.ReadInnerXml().ToString().Trim()
                         End Select
                 End Select
-                Threading.Thread.Sleep(HTLEFT)
+                Threading.Thread.Sleep(10)
                 If idx <> Nothing And TITLE <> Nothing And MSG <> Nothing = True Then
                     If My.Settings.ViewALARM.ToArray.Any(Function(x) x.ToString = idx) = False Then
                         If idx > 0 Then
