@@ -30,7 +30,7 @@ Partial Class frmMAIN
         Me.rasWatch = New DotRas.RasConnectionWatcher(Me.components)
         Me.timerConnect = New System.Windows.Forms.Timer(Me.components)
         Me.TimerPING = New System.Windows.Forms.Timer(Me.components)
-        Me.NotiftIcon1 = New System.Windows.Forms.NotifyIcon(Me.components)
+        Me.NotifyIcon1 = New System.Windows.Forms.NotifyIcon(Me.components)
         Me.pnlConnectBTN = New System.Windows.Forms.Panel()
         Me.picConnBtn = New System.Windows.Forms.PictureBox()
         Me.picConnTxt1 = New System.Windows.Forms.PictureBox()
@@ -118,12 +118,12 @@ Partial Class frmMAIN
         '
         Me.TimerPING.Interval = 1
         '
-        'NotiftIcon1
+        'NotifyIcon1
         '
-        Me.NotiftIcon1.BalloonTipIcon = System.Windows.Forms.ToolTipIcon.Info
-        Me.NotiftIcon1.Icon = CType(resources.GetObject("NotiftIcon1.Icon"), System.Drawing.Icon)
-        Me.NotiftIcon1.Text = "VPN Connector"
-        Me.NotiftIcon1.Visible = True
+        Me.NotifyIcon1.BalloonTipIcon = System.Windows.Forms.ToolTipIcon.Info
+        Me.NotifyIcon1.Icon = CType(resources.GetObject("NotifyIcon1.Icon"), System.Drawing.Icon)
+        Me.NotifyIcon1.Text = "VPN Connector"
+        Me.NotifyIcon1.Visible = True
         '
         'pnlConnectBTN
         '
@@ -656,7 +656,7 @@ Partial Class frmMAIN
   Friend WithEvents timerConnect As System.Windows.Forms.Timer
   Private WithEvents rasWatch As DotRas.RasConnectionWatcher
   Friend WithEvents TimerPING As System.Windows.Forms.Timer
-  Friend WithEvents NotiftIcon1 As NotifyIcon
+  Friend WithEvents NotifyIcon1 As NotifyIcon
   Friend WithEvents pnlConnectBTN As Panel
   Friend WithEvents pnlTopBAR As Panel
   Friend WithEvents picConnTxt2 As PictureBox

@@ -48,9 +48,9 @@ Public Class frmMAIN
     Private Const WM_NCHITTEST As Integer = &H84
 
     Private Sub ShowBaloonTip(ByVal TITLE As String, ByVal MSG As String, Optional ByVal ShowTime As Integer = 5000)
-        NotiftIcon1.BalloonTipTitle = TITLE
-        NotiftIcon1.BalloonTipText = MSG
-        NotiftIcon1.ShowBalloonTip(ShowTime)
+        NotifyIcon1.BalloonTipTitle = TITLE
+        NotifyIcon1.BalloonTipText = MSG
+        NotifyIcon1.ShowBalloonTip(ShowTime)
     End Sub
 
     Private Sub POPUP(ByVal IMG As Integer, ByVal MSG1 As String, ByVal MSG2 As String, ByVal PbarShow As Boolean, ByVal SHOW As Boolean)
@@ -698,9 +698,9 @@ Public Class frmMAIN
     End Sub
 
 
-    Private Sub NotifyIcon1_MouseDoubleClick(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles NotiftIcon1.MouseDoubleClick
+    Private Sub NotifyIcon1_MouseDoubleClick(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles NotifyIcon1.MouseDoubleClick
         Me.Visible = True
-        NotiftIcon1.Visible = False
+        NotifyIcon1.Visible = False
         Me.WindowState = FormWindowState.Normal
         Me.ShowInTaskbar = True
 
@@ -856,8 +856,8 @@ Public Class frmMAIN
     Private Sub picMiniBTN_Click(sender As Object, e As EventArgs) Handles picMiniBTN.Click
         Me.WindowState = FormWindowState.Minimized
         Me.ShowInTaskbar = True
-        NotiftIcon1.Visible = True
-        NotiftIcon1.ShowBalloonTip(2000, "트레이 실행 알림", "최소화 버튼을 누르신경우 트레이 아이콘으로 이동됩니다.더블클릭하시면 프로그램이 화면에 보여집니다.", ToolTipIcon.Info)
+        NotifyIcon1.Visible = True
+        NotifyIcon1.ShowBalloonTip(2000, "트레이 실행 알림", "최소화 버튼을 누르신경우 트레이 아이콘으로 이동됩니다.더블클릭하시면 프로그램이 화면에 보여집니다.", ToolTipIcon.Info)
     End Sub
 
     Private Sub picMiniBTN_MouseHover(sender As Object, e As EventArgs) Handles picMiniBTN.MouseHover

@@ -143,8 +143,8 @@ Public Class FormTests
                      Assert.True(Until(Function() Settings.ViewALARM.Contains("102") AndAlso Settings.ViewALARM.Count = 5, 15))
                      Until(Function() False, 1)
                      Assert.Equal({"2", "3", "4", "101", "102"}, Settings.ViewALARM.Cast(Of String)())
-                     Assert.Equal("점검 안내", form.NotiftIcon1.BalloonTipTitle)
-                     Assert.Equal("매주 화요일 새벽 4시에 서버 점검이 있습니다.", form.NotiftIcon1.BalloonTipText)
+                     Assert.Equal("점검 안내", form.NotifyIcon1.BalloonTipTitle)
+                     Assert.Equal("매주 화요일 새벽 4시에 서버 점검이 있습니다.", form.NotifyIcon1.BalloonTipText)
                  End Sub, Sub()
                               ' The notices thread of the form before may still be reading.
                               Threading.Thread.Sleep(2000)
@@ -189,11 +189,11 @@ Public Class FormTests
     <Fact>
     Public Sub TrayHoverDragAndPasswordClick()
         WithForm(Sub(form)
-                     Raise(form.NotiftIcon1, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
-                     Assert.False(form.NotiftIcon1.Visible)
+                     Raise(form.NotifyIcon1, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+                     Assert.False(form.NotifyIcon1.Visible)
                      Assert.True(form.Visible)
                      Raise(form.picMiniBTN, "OnClick")
-                     Assert.True(form.NotiftIcon1.Visible)
+                     Assert.True(form.NotifyIcon1.Visible)
                      For Each button As PictureBox In {form.picMiniBTN, form.picExitBTN}
                          Dim image As Image = button.BackgroundImage
                          Raise(button, "OnMouseHover")
