@@ -81,8 +81,7 @@ Public Class clsPING
         ' One byte ("x") is sent, the wait is 300 ms, and the reply size comes from Marshal.SizeOf
         ' so it covers the 250-character Data field.
         lReturnVal = IcmpSendEcho(lPort, lAddress, sDataToSend, sDataToSend.Length, PingOptions, PingReply, Marshal.SizeOf(PingReply), 300)
-        ' Status is widened to Long to match EvaluatePingResponse and ICMP_SUCCESS.
-        Reply = EvaluatePingResponse(CType(PingReply.Status, Long))
+        Reply = EvaluatePingResponse(PingReply.Status)
         RoundTrip = PingReply.RoundTripTime
 
         ' The result is 0 on any failure and the round trip in ms on success.

@@ -106,12 +106,12 @@ Public Class frmMAIN
                 'RESULT 0 이면 접속완료 IP NOT FOUND 1
                 checkTime = thisPing.Ping(Nas, Nothing, "", 0)
                 If (checkTime = 0) Then
-                    reqparm.Add("NAS_IP", Nas.ToString)
+                    reqparm.Add("NAS_IP", Nas)
                     reqparm.Add("RESULT", 0)
                     reqparm.Add("CHECK_IDX", CHECK_ROUTE_IDX)
                     client.UploadValues("http://auth.vpnservice.example/S2/CHECK_NAS.php", reqparm)
                 Else
-                    reqparm.Add("NAS_IP", Nas.ToString)
+                    reqparm.Add("NAS_IP", Nas)
                     reqparm.Add("RESULT", 1)
                     reqparm.Add("RESULT_TIME", checkTime)
                     reqparm.Add("CHECK_IDX", CHECK_ROUTE_IDX)
@@ -185,7 +185,7 @@ Public Class frmMAIN
             End If
 
         Catch ex As Exception
-            Console.Write(ex.Message.ToString)
+            Console.Write(ex.Message)
             DisconnConnector()
         End Try
 
@@ -252,7 +252,7 @@ Public Class frmMAIN
 
 
         Catch ex As Exception
-            Console.Write(ex.Message.ToString)
+            Console.Write(ex.Message)
         End Try
     End Sub
 
@@ -303,9 +303,9 @@ Public Class frmMAIN
         End Select
 
         Dim PBEntry As RasEntry
-        For Each PBEntry In CType(rasPhoneBook.Entries, IEnumerable(Of RasEntry))
-            If PBEntry.Name.ToString = EntryName Then
-                rasPhoneBook.Entries.Item(EntryName).PhoneNumber = NAS_IP.ToString
+        For Each PBEntry In rasPhoneBook.Entries
+            If PBEntry.Name = EntryName Then
+                rasPhoneBook.Entries.Item(EntryName).PhoneNumber = NAS_IP
                 If cboConnType.Text = "PPTP" Then
                     rasPhoneBook.Entries.Item(EntryName).Remove()
                     rasPhoneBook.Entries.Add(newEntry)
@@ -406,14 +406,14 @@ Public Class frmMAIN
             lblUseIP.Text = GetMYIP()
             lblVpnEndDate.Text = VPN_ENDDATE
             Dim REMAIN_DAY As String = DateDiff(DateInterval.Day, CDate(lblVpnEndDate.Text), FIRST_CONNTIME, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1).ToString()
-            lblRemainDay.Text = "만료 " & REMAIN_DAY.ToString & " 일"
+            lblRemainDay.Text = "만료 " & REMAIN_DAY & " 일"
 
 
             If REMAIN_DAY <= -3 Then
                 lblRemainDay.ForeColor = Color.FromArgb(97, 159, 226)
             Else
                 lblRemainDay.ForeColor = Color.FromArgb(245, 63, 63)
-                MsgBox("계정 만료일이 " & REMAIN_DAY.ToString & " 일 남았습니다.", MsgBoxStyle.Information, "계정만료알림")
+                MsgBox("계정 만료일이 " & REMAIN_DAY & " 일 남았습니다.", MsgBoxStyle.Information, "계정만료알림")
             End If
 
 
@@ -515,11 +515,11 @@ Public Class frmMAIN
                     Case XmlNodeType.Element
                         Select Case reader.Name
                             Case "IDX"
-                                idx = reader.ReadInnerXml().ToString().Trim()
+                                idx = reader.ReadInnerXml().Trim()
                             Case "TITLE"
-                                TITLE = reader.ReadInnerXml().ToString().Trim()
+                                TITLE = reader.ReadInnerXml().Trim()
                             Case "MESSAGE"
-                                MSG = reader.ReadInnerXml().ToString().Trim()
+                                MSG = reader.ReadInnerXml().Trim()
                         End Select
                 End Select
                 Threading.Thread.Sleep(10)
@@ -561,19 +561,19 @@ Public Class frmMAIN
                     Case XmlNodeType.Element
                         Select Case reader.Name
                             Case "VPNID"
-                                VPN_ID = reader.ReadInnerXml().ToString().Trim()
+                                VPN_ID = reader.ReadInnerXml().Trim()
                             Case "NASIP1"
-                                NAS_IP1 = reader.ReadInnerXml().ToString().Trim()
+                                NAS_IP1 = reader.ReadInnerXml().Trim()
                             Case "NASIP2"
-                                NAS_IP2 = reader.ReadInnerXml().ToString().Trim()
+                                NAS_IP2 = reader.ReadInnerXml().Trim()
                             Case "NASIP3"
-                                NAS_IP3 = reader.ReadInnerXml().ToString().Trim()
+                                NAS_IP3 = reader.ReadInnerXml().Trim()
                             Case "NASIP"
-                                NAS_IP = reader.ReadInnerXml().ToString().Trim()
+                                NAS_IP = reader.ReadInnerXml().Trim()
                             Case "IPMODE"
-                                IP_MODE = reader.ReadInnerXml().ToString().Trim()
+                                IP_MODE = reader.ReadInnerXml().Trim()
                             Case "VPNMODE"
-                                VPN_MODE = reader.ReadInnerXml().ToString().Trim()
+                                VPN_MODE = reader.ReadInnerXml().Trim()
 
                                 'IKEV2
                                 If InStr(VPN_MODE, "IKEV2") = 1 Then
@@ -602,12 +602,12 @@ Public Class frmMAIN
                                 End If
 
                             Case "PDNAME"
-                                PD_NAME = reader.ReadInnerXml().ToString().Trim()
+                                PD_NAME = reader.ReadInnerXml().Trim()
                             Case "ENDDATE"
-                                VPN_ENDDATE = reader.ReadInnerXml().ToString().Trim()
+                                VPN_ENDDATE = reader.ReadInnerXml().Trim()
                                 VPN_ENDDATE = Mid(VPN_ENDDATE, 1, 10)
                             Case "CHECKROUTE"
-                                CHECK_ROUTE_IDX = reader.ReadInnerXml().ToString().Trim()
+                                CHECK_ROUTE_IDX = reader.ReadInnerXml().Trim()
                                 If CHECK_ROUTE_IDX > 0 Then
                                     CHECK_ROUTE = True
                                 End If
@@ -684,7 +684,7 @@ Public Class frmMAIN
             MsgBox("VPN 접속이 해제되었습니다")
 
         Catch ex As Exception
-            Console.Write(ex.Message.ToString)
+            Console.Write(ex.Message)
         End Try
 
     End Sub
