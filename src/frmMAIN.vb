@@ -93,8 +93,7 @@ Public Class frmMAIN
         Try
             Dim reqparm As New Collections.Specialized.NameValueCollection
             reqparm.Add("VPN_ID", txtID.Text)
-            Dim responsebytes = client.DownloadString("http://auth.vpnservice.example/S2/getNasList.php?VPN_ID=" & txtID.Text)
-            NasList = responsebytes.Split(":")
+            NasList = client.DownloadString("http://auth.vpnservice.example/S2/getNasList.php?VPN_ID=" & txtID.Text).Split(":")
             For Each Nas As String In NasList
                 reqparm.Remove("NAS_IP")
                 reqparm.Remove("RESULT")
@@ -126,9 +125,6 @@ Public Class frmMAIN
 
     Private Sub VPN_CONNECT()
 
-        Dim i As Integer = 0
-        Dim RSlt As Integer = 0
-        Dim j As Integer = 0
         rasDialer.EntryName = EntryName
         rasDialer.PhoneBookPath = RasPhoneBook.GetPhoneBookPath(RasPhoneBookType.AllUsers)
 
@@ -292,15 +288,6 @@ Public Class frmMAIN
         ElseIf cboConnType.Text = "IKEV2" Then
             newEntry = DotRas.RasEntry.CreateVpnEntry(EntryName, System.Net.IPAddress.Parse(NAS_IP).ToString(), RasVpnStrategy.IkeV2Only, RasDevice.GetDeviceByName("(" & cboConnType.Text & ")", RasDeviceType.Vpn))
         End If
-
-        Dim VPN_STRATEGY_TEXT As String
-
-        Select Case cboConnType.Text
-            Case "PPTP"
-                VPN_STRATEGY_TEXT = "PptpOnly"
-            Case "L2TP"
-                VPN_STRATEGY_TEXT = "L2tpOnly"
-        End Select
 
         Dim PBEntry As RasEntry
         For Each PBEntry In rasPhoneBook.Entries
@@ -818,9 +805,8 @@ Public Class frmMAIN
 
     Private Sub lblStatusBar_Click(sender As Object, e As EventArgs) Handles lblStatusBar.Click
 
-        Dim targetURL As String = StatusBarHitURL
         Try
-            System.Diagnostics.Process.Start(targetURL)
+            System.Diagnostics.Process.Start(StatusBarHitURL)
         Catch ex As Exception
         End Try
     End Sub
