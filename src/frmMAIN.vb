@@ -138,13 +138,13 @@ Public Class frmMAIN
             End If
 
 
-            If VPN_ID = txtID.Text = False Or VPN_ID = "ERROR" Or VPN_ID = Nothing = True Then
+            If VPN_ID <> txtID.Text Or VPN_ID = "ERROR" Or VPN_ID = Nothing Then
                 MsgBox("로그인 할수없습니다. 회원 아이디나 비밀번호를 확인하십시요. 또한 중복접속인경우 이용 하실수 없습니다. ", MsgBoxStyle.Critical)
                 BtnConnAction(0)
                 POPUP(0, False, False, False, False)
                 Exit Sub
             Else
-                If NAS_IP = Nothing Or NAS_IP = "0.0.0.0" = True Then
+                If NAS_IP = Nothing Or NAS_IP = "0.0.0.0" Then
                     MsgBox("로그인 할수없습니다.접속 정보를 수신할수없습니다.", MsgBoxStyle.Critical)
                     BtnConnAction(0)
                     POPUP(0, False, False, False, False)
@@ -188,7 +188,7 @@ Public Class frmMAIN
     End Sub
 
     Private Sub btn_DISCONNECT_Click(sender As System.Object, e As System.EventArgs)
-        If MsgBox("접속을 해제하시겠습니까?", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok = True Then
+        If MsgBox("접속을 해제하시겠습니까?", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
 
             rasWatch.EnableRaisingEvents = False
             rasWatch.Dispose()
@@ -510,7 +510,7 @@ Public Class frmMAIN
                         End Select
                 End Select
                 Threading.Thread.Sleep(10)
-                If idx <> Nothing And TITLE <> Nothing And MSG <> Nothing = True Then
+                If idx <> Nothing And TITLE <> Nothing And MSG <> Nothing Then
                     If My.Settings.ViewALARM.ToArray.Any(Function(x) x.ToString = idx) = False Then
                         If idx > 0 Then
                             My.Settings.ViewALARM.Add(idx)
@@ -760,7 +760,7 @@ Public Class frmMAIN
             BtnConnAction(1)
             Login()
         Else
-            If MsgBox("접속을 해제하시겠습니까?", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok = True Then
+            If MsgBox("접속을 해제하시겠습니까?", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                 POPUP(0, "접속을 해제하고있습니다.", "잠시만기다려주십시요.", False, True)
                 picConnBtn.Enabled = False
                 rasWatch.EnableRaisingEvents = False
