@@ -103,7 +103,7 @@ Public Class frmMAIN
 
                 'ICMP를 보내고 결과 값을 RESULT로 리턴합니다.
                 'RESULT 0 이면 접속완료 IP NOT FOUND 1
-                checkTime = thisPing.Ping(Nas, Nothing, "", 0)
+                checkTime = thisPing.Ping(Nas)
                 If (checkTime = 0) Then
                     reqparm.Add("NAS_IP", Nas)
                     reqparm.Add("RESULT", 0)
